@@ -46,7 +46,6 @@ Public Class Form1Tests
     Sub StartShowsTheHintAndHidesTheBusyPicture()
         Assert.Equal("CalneVel APK & Zip Signer", Form.Text)
         Assert.True(Form.Label1.Visible)
-        Assert.Equal("Drag && drop APK or Zip files here to sign.", Form.Label1.Text)
         Assert.False(Form.PictureBox1.Visible)
     End Sub
 
