@@ -51,10 +51,11 @@ Public Class Form1Tests
 
     <Fact>
     Sub DroppedFilesAreListedInOrderAndOtherDataIsRefused()
-        Assert.Equal(DragDropEffects.Copy, Drag("OnDragEnter", FileDrop("/a/b.apk", "/a/a.zip")).Effect)
+        Dim files = FileDrop("/a/b.apk", "/a/a.zip")
+        Assert.Equal(DragDropEffects.Copy, Drag("OnDragEnter", files).Effect)
         Assert.Equal(DragDropEffects.None, Drag("OnDragEnter", New DataObject(DataFormats.Text, "/a/b.apk")).Effect)
 
-        Drag("OnDragDrop", FileDrop("/a/b.apk", "/a/a.zip"))
+        Drag("OnDragDrop", files)
 
         Assert.Equal({"/a/b.apk", "/a/a.zip"}, Form.ListBox1.Items.Cast(Of String)())
         Assert.False(Form.Label1.Visible)
