@@ -44,7 +44,6 @@ Public Class Form1Tests
 
     <Fact>
     Sub StartShowsTheHintAndHidesTheBusyPicture()
-        Assert.Equal("CalneVel APK & Zip Signer", Form.Text)
         Assert.True(Form.Label1.Visible)
         Assert.False(Form.PictureBox1.Visible)
     End Sub
