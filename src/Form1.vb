@@ -12,6 +12,8 @@ Public Class Form1
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Label1.Hide()
         PictureBox1.Show()
+        ' Sign stays off until the run ends, so a second click cannot sign the same files at once.
+        Button2.Enabled = False
 
         ' Signing runs off the UI thread so the form stays responsive.
         Dim Sign As New Thread(AddressOf ThreadTask)
@@ -28,7 +30,9 @@ Public Class Form1
 
     Private Sub ThreadTask()
         Try
-            For Each item In ListBox1.Items
+            Dim Failed As String = ""
+            ' A copy of the list, so that Clear or a drop during the run cannot break the loop.
+            For Each item In ListBox1.Items.Cast(Of Object)().ToArray()
                 Dim PSI As New ProcessStartInfo
                 PSI.FileName = "java.exe"
                 PSI.CreateNoWindow = True
@@ -37,12 +41,22 @@ Public Class Form1
                 ' C:\mods\app.apk gives C:\mods\app-signed.apk. Paths are quoted so spaces
                 ' survive, and testsign.jar must sit beside the executable.
                 PSI.Arguments = "-classpath """ & Application.StartupPath & "\testsign.jar"" testsign """ & item & """ """ & Path.GetDirectoryName(item) & "\" & Path.GetFileNameWithoutExtension(item) & "-signed" & Path.GetExtension(item) & """"
-                ' Waiting makes files sign one at a time, in list order.
-                Process.Start(PSI).WaitForExit()
+                ' Waiting makes files sign one at a time, in list order; a non-zero exit code
+                ' means the file was not signed.
+                Using Signer As Process = Process.Start(PSI)
+                    Signer.WaitForExit()
+                    If Signer.ExitCode <> 0 Then Failed &= vbCrLf & item
+                End Using
             Next
+            If Failed <> "" Then Throw New Exception("These file(s) could not be signed:" & Failed)
 
             ThreadComplete()
         Catch ex As Exception
+            ' Controls are touched on the UI thread, as in ThreadComplete.
+            Me.Invoke(New Complete(Sub()
+                                       PictureBox1.Hide()
+                                       Button2.Enabled = True
+                                   End Sub))
             MessageBox.Show(ex.Message, Me.Text & " Error", MessageBoxButtons.OKCancel, MessageBoxIcon.Warning)
         End Try
     End Sub
@@ -55,6 +69,7 @@ Public Class Form1
             Me.Invoke(New Complete(AddressOf ThreadComplete))
         Else
             PictureBox1.Hide()
+            Button2.Enabled = True
             MsgBox("File(s) signed successfully!", MsgBoxStyle.Information, "Success")
         End If
     End Sub

@@ -89,6 +89,18 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Sub SignWarnsOfAFileThatCouldNotBeSignedAndSignsTheRest()
+        Directory.CreateDirectory(Folder)
+        Dim bad = Path.Combine(Folder, "bad.apk")
+        File.WriteAllText(bad, "not a zip")
+        Drag("OnDragDrop", FileDrop(bad, MakeZip(Path.Combine(Folder, "good.zip"))))
+
+        Assert.Equal(Form.Text & " Error", ClickAndCloseBox(Form.Button2))
+        Assert.True(File.Exists(Path.Combine(Folder, "good-signed.zip")))
+        Assert.False(File.Exists(Path.Combine(Folder, "bad-signed.apk")))
+    End Sub
+
+    <Fact>
     Sub SignWithoutJavaShowsTheWarningBox()
         Dim input = MakeZip(Path.Combine(Folder, "app.apk"))
         Drag("OnDragDrop", FileDrop(input))
